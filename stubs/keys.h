@@ -1,0 +1,33 @@
+/*
+ * Stand-in code shared by the two key library stand-ins (libSydemex.so for the wizard,
+ * libzalnelia3fx.so for SydeMex). The maker's Windows DLLs can't be had; these make real
+ * product keys of their own kind, read real file versions and keep the keys of the last run.
+ */
+#ifndef KEYS_H
+#define KEYS_H
+
+#include <stddef.h>
+
+#define KEY_VERSION 30          /* shown as 3.0 */
+#define KEYS_LAST 1000          /* returned together with the last key */
+#define KEYS_ABORTED 1002       /* the progress callback asked to stop */
+
+/* Reads the version from the VS_FIXEDFILEINFO block of a file; 0, or -1 with the parts left 0. */
+int keys_file_version(const char *path, unsigned *major, unsigned *minor, unsigned *build, unsigned *revision);
+
+/* The table of key lengths and how many keys a run makes at each. */
+int keys_table_size(void);
+int keys_table_digits(int entry);
+int keys_table_count(int entry);
+
+/* Fills buf with random bytes from a new seed, the given one mixed in. */
+void keys_random(unsigned char *buf, size_t size, unsigned seed);
+
+/* Makes count distinct keys of the given digits. progress(done, context) is called after each
+   key; a non-zero return stops the run with KEYS_ABORTED. Returns 0 when done. */
+int keys_make(int count, int digits, unsigned seed, int (*progress)(int done, void *context), void *context);
+
+/* Copies the next key of the last run into key; 0, or KEYS_LAST together with the last key. */
+int keys_next(char *key);
+
+#endif
