@@ -446,7 +446,7 @@ namespace Sydemex
             int err = 0;
             int pos = 0;
             // A capacity of 19 bounds the buffer kmtGetKey fills.
-            StringBuilder idKey = new StringBuilder(0, 19);
+            StringBuilder idKey = new StringBuilder(19, 19);
             sw.WriteLine("\r\n" + Sydemex.Properties.Resources.SAVE_FILE_PRODUCT_KEY);
             for (int i = 0; i < Program.behavior.numberOfKeys; i++)
             {
