@@ -188,13 +188,14 @@ namespace Sydemex
                     case STEP_7:
                         {
                             // Arriving here with Number of 2 means step 6 was passed over (5 + 2 =
-                            // 7). reverse is set to -2 in that case and -1 otherwise, so it
-                            // matches the size of the jump that led here.
+                            // 7). reverse is set to -2 in that case and -1 after step 6, so it
+                            // matches the size of the jump that led here; coming back from step 8
+                            // keeps it.
                             if (Number == 2)
                             {
                                 m_frmFigures.reverse = -2;
                             }
-                            else
+                            else if (Number == 1)
                             {
                                 m_frmFigures.reverse = -1;
                             }
