@@ -21,7 +21,7 @@ namespace Sydemex
             currentDirectory = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
             personalDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments);
             userName = Environment.UserName;
-            installDate = File.GetLastWriteTime(typeof(behavior).Assembly.Location).ToString();
+            installDate = File.GetLastWriteTime(typeof(behavior).Assembly.Location).ToShortDateString();
         }
     }
 }

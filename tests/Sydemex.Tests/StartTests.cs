@@ -44,7 +44,7 @@ namespace Sydemex.Tests
             Assert.Equal(string.Format(Resources.START_VERSION_PRODUCT_KEY, 3, 0), keyVersion);
             Assert.Equal(Resources.START_TIME_FORMAT_A, timeFormat);
             Assert.Equal(Resources.START_USERNAME + Environment.UserName, user);
-            Assert.Equal(File.GetLastWriteTime(typeof(frmMain).Assembly.Location).ToString(), installed);
+            Assert.Equal(File.GetLastWriteTime(typeof(frmMain).Assembly.Location).ToShortDateString(), installed);
             Assert.Equal(Wizard.Title(2), next);
         }
 
