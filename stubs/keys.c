@@ -21,38 +21,58 @@ int keys_table_size(void) { return (int)(sizeof table_digits / sizeof table_digi
 int keys_table_digits(int entry) { return table_digits[entry]; }
 int keys_table_count(int entry) { return table_count[entry]; }
 
-int keys_file_version(const char *path, unsigned *major, unsigned *minor, unsigned *build, unsigned *revision)
+unsigned char *keys_read_file(const char *path, long *size)
 {
-    FILE *file = fopen(path, "rb");
-    unsigned char block[16];
-    int found = 0;
-    size_t have = 0;
-    int c;
+    FILE *stream = fopen(path, "rb");
+    unsigned char *data;
 
-    *major = *minor = *build = *revision = 0;
-    if (file == NULL)
-        return -1;
-    /* Slides a 16-byte window over the file: the signature 0xFEEF04BD, the structure version,
-       then the file version as two DWORDs (major.minor, build.revision). */
-    while ((c = fgetc(file)) != EOF) {
-        if (have == sizeof block) {
-            memmove(block, block + 1, sizeof block - 1);
-            have--;
-        }
-        block[have++] = (unsigned char)c;
-        if (have == sizeof block && block[0] == 0xBD && block[1] == 0x04 && block[2] == 0xEF && block[3] == 0xFE) {
-            found = 1;
-            break;
+    if (stream == NULL)
+        return NULL;
+    fseek(stream, 0, SEEK_END);
+    *size = ftell(stream);
+    rewind(stream);
+    data = malloc(*size > 0 ? *size : 1);
+    if (data != NULL && fread(data, 1, *size, stream) != (size_t)*size) {
+        free(data);
+        data = NULL;
+    }
+    fclose(stream);
+    return data;
+}
+
+int keys_version(const unsigned char *data, long size, unsigned version[4])
+{
+    static const unsigned char signature[] = { 0xBD, 0x04, 0xEF, 0xFE };
+    long i;
+
+    version[0] = version[1] = version[2] = version[3] = 0;
+    /* The signature, the structure version, then the file version as two DWORDs
+       (major.minor, build.revision). */
+    for (i = 0; i + 16 <= size; i++) {
+        if (memcmp(data + i, signature, sizeof signature) == 0) {
+            version[1] = data[i + 8] | data[i + 9] << 8;
+            version[0] = data[i + 10] | data[i + 11] << 8;
+            version[3] = data[i + 12] | data[i + 13] << 8;
+            version[2] = data[i + 14] | data[i + 15] << 8;
+            return 0;
         }
     }
-    fclose(file);
-    if (!found)
-        return -1;
-    *minor = block[8] | block[9] << 8;
-    *major = block[10] | block[11] << 8;
-    *revision = block[12] | block[13] << 8;
-    *build = block[14] | block[15] << 8;
-    return 0;
+    return -1;
+}
+
+int keys_file_version(const char *path, unsigned *major, unsigned *minor, unsigned *build, unsigned *revision)
+{
+    long size = 0;
+    unsigned char *data = keys_read_file(path, &size);
+    unsigned version[4];
+    int rc = keys_version(data, data != NULL ? size : 0, version);
+
+    free(data);
+    *major = version[0];
+    *minor = version[1];
+    *build = version[2];
+    *revision = version[3];
+    return rc;
 }
 
 static uint64_t next_random(void)

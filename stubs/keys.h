@@ -12,6 +12,13 @@
 #define KEYS_LAST 1000          /* returned together with the last key */
 #define KEYS_ABORTED 1002       /* the progress callback asked to stop */
 
+/* Reads a whole file; the data (to free), or NULL when it can't be read. */
+unsigned char *keys_read_file(const char *path, long *size);
+
+/* Finds the version (major, minor, build, revision) in a VS_FIXEDFILEINFO block of the data;
+   0, or -1 with the parts left 0. */
+int keys_version(const unsigned char *data, long size, unsigned version[4]);
+
 /* Reads the version from the VS_FIXEDFILEINFO block of a file; 0, or -1 with the parts left 0. */
 int keys_file_version(const char *path, unsigned *major, unsigned *minor, unsigned *build, unsigned *revision);
 

@@ -36,6 +36,8 @@ struct fz_file {
     unsigned char *data;
     long size;
     struct fz_slot *slot;
+    int has_version;
+    unsigned version[4];
 };
 
 static int entry;
@@ -113,27 +115,16 @@ int kmtMakeDirectory(const char *path)
     return rc;
 }
 
-/* Reads a whole file and finds its identity slot; 0, or -1 when it can't be read. */
+/* Reads a whole file and finds its version and identity slot; 0, or -1 when it can't be read. */
 static int fz_read(const char *path, struct fz_file *file)
 {
-    FILE *stream = fopen(path, "rb");
     long i;
 
-    file->data = NULL;
     file->slot = NULL;
-    if (stream == NULL)
+    file->data = keys_read_file(path, &file->size);
+    if (file->data == NULL)
         return -1;
-    fseek(stream, 0, SEEK_END);
-    file->size = ftell(stream);
-    rewind(stream);
-    file->data = malloc(file->size > 0 ? file->size : 1);
-    if (file->data == NULL || fread(file->data, 1, file->size, stream) != (size_t)file->size) {
-        fclose(stream);
-        free(file->data);
-        file->data = NULL;
-        return -1;
-    }
-    fclose(stream);
+    file->has_version = keys_version(file->data, file->size, file->version) == 0;
     for (i = 0; i + (long)sizeof(struct fz_slot) <= file->size; i++) {
         if (memcmp(file->data + i, FZ_MARKER, sizeof FZ_MARKER) == 0) {
             file->slot = (struct fz_slot *)(file->data + i);
@@ -169,7 +160,6 @@ int kmtPutIdentity(const char *path, const char *manufacture, const char *produc
 {
     struct fz_file file;
     struct fz_identity *identity;
-    unsigned major, minor, build, revision;
 
     if (fz_read(path, &file) != 0)
         return -4002;
@@ -189,8 +179,7 @@ int kmtPutIdentity(const char *path, const char *manufacture, const char *produc
     identity->hardware = hardware;
     identity->figures = figures;
     /* The magic code comes from the identity and the file's build, so x86 and x64 differ. */
-    keys_file_version(path, &major, &minor, &build, &revision);
-    identity->magicCode = fnv1a(fnv1a(2166136261u, identity, sizeof *identity), &build, sizeof build);
+    identity->magicCode = fnv1a(fnv1a(2166136261u, identity, sizeof *identity), &file.version[2], sizeof file.version[2]);
     if (identity->magicCode == 0)
         identity->magicCode = 1;
     *magicCode = identity->magicCode;
@@ -200,7 +189,6 @@ int kmtPutIdentity(const char *path, const char *manufacture, const char *produc
 int kmtMoveIdentity(const char *source, const char *destination, unsigned magicCode, const char *manufacture, const char *productName, const char *productKey)
 {
     struct fz_file from, to;
-    unsigned sv[4], dv[4];
     size_t i, length = strlen(productKey);
     int rc = 0;
 
@@ -210,11 +198,11 @@ int kmtMoveIdentity(const char *source, const char *destination, unsigned magicC
         free(from.data);
         return -3105;
     }
-    if (keys_file_version(source, &sv[0], &sv[1], &sv[2], &sv[3]) != 0 || from.slot == NULL)
+    if (!from.has_version || from.slot == NULL)
         rc = -3100;
     else if (from.slot->identity.state == 0)
         rc = 4000;
-    else if (keys_file_version(destination, &dv[0], &dv[1], &dv[2], &dv[3]) != 0 || memcmp(sv, dv, sizeof sv) != 0 || to.slot == NULL)
+    else if (!to.has_version || memcmp(from.version, to.version, sizeof from.version) != 0 || to.slot == NULL)
         rc = -3101;
     else if (to.slot->identity.state != 0)
         rc = -3000;
