@@ -74,10 +74,7 @@ namespace Sydemex.Tests
                 wizard.Next(6);
                 wizard.Next(7);
                 wizard.Next(8);
-                wizard.Type(source);
-                wizard.Next(9);
-                wizard.Next(10);
-                wizard.WaitFor(11);
+                wizard.RunHermitCrabFromSource(source, 8);
 
                 Assert.Equal(Resources.ERR_SUCCESS, wizard.Text("labResult1"));
                 Assert.True(File.Exists(Path.Combine(wizard.Documents, "Acme", "Widget", "x64", "installer", "mgc2fzi.dll")));
@@ -92,10 +89,7 @@ namespace Sydemex.Tests
             using (Wizard wizard = new Wizard())
             {
                 wizard.RunHermitCrabToSource("Acme", "Gadget", magicCode, productKey);
-                wizard.Type(source);
-                wizard.Next(10);
-                wizard.Next(11);
-                wizard.WaitFor(12);
+                wizard.RunHermitCrabFromSource(source, 9);
 
                 Assert.Equal(Resources.ERR_PRODUCTNAME, wizard.Text("labResult1"));
                 Assert.False(File.Exists(Path.Combine(wizard.Documents, "Acme", "Gadget", "x64", "inside", "mgc2fzi.dll")));

@@ -146,6 +146,15 @@ namespace Sydemex.Tests
             Next(step);
         }
 
+        /// <summary>From the source step (the given one): source, Conditions and Execute, to Finish.</summary>
+        public void RunHermitCrabFromSource(string source, int step)
+        {
+            Type(source);
+            Next(step + 1);
+            Next(step + 2);
+            WaitFor(step + 3);
+        }
+
         public void Dispose()
         {
             Main.Dispose();
