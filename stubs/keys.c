@@ -40,16 +40,21 @@ unsigned char *keys_read_file(const char *path, long *size)
     return data;
 }
 
+static unsigned int read_dword(const unsigned char *data)
+{
+    return data[0] | data[1] << 8 | (unsigned int)data[2] << 16 | (unsigned int)data[3] << 24;
+}
+
 int keys_version(const unsigned char *data, long size, unsigned version[4])
 {
-    static const unsigned char signature[] = { 0xBD, 0x04, 0xEF, 0xFE };
     long i;
 
     version[0] = version[1] = version[2] = version[3] = 0;
     /* The signature, the structure version, then the file version as two DWORDs
-       (major.minor, build.revision). */
+       (major.minor, build.revision). The two are compared one at a time, so that this code
+       holds no copy of the pair that it could find in its own library. */
     for (i = 0; i + 16 <= size; i++) {
-        if (memcmp(data + i, signature, sizeof signature) == 0) {
+        if (read_dword(data + i) == VERSION_SIGNATURE && read_dword(data + i + 4) == VERSION_STRUCTURE) {
             version[1] = data[i + 8] | data[i + 9] << 8;
             version[0] = data[i + 10] | data[i + 11] << 8;
             version[3] = data[i + 12] | data[i + 13] << 8;

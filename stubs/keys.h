@@ -1,5 +1,5 @@
 /*
- * Stand-in code shared by the two key library stand-ins (libSydemex.so for the wizard,
+ * Stand-in code shared by the two key library stand-ins (Sydemex.dll for the wizard,
  * libzalnelia3fx.so for SydeMex). The maker's Windows DLLs can't be had; these make real
  * product keys of their own kind, read real file versions and keep the keys of the last run.
  */
@@ -11,6 +11,20 @@
 #define KEY_VERSION 30          /* shown as 3.0 */
 #define KEYS_LAST 1000          /* returned together with the last key */
 #define KEYS_ABORTED 1002       /* the progress callback asked to stop */
+
+/* A version block (VS_FIXEDFILEINFO): the signature, then the structure version. */
+#define VERSION_SIGNATURE 0xFEEF04BDu
+#define VERSION_STRUCTURE 0x00010000u
+
+struct fixed_file_info {
+    unsigned int signature, strucVersion, fileVersionMS, fileVersionLS, productVersionMS,
+                 productVersionLS, flagsMask, flags, os, type, subtype, dateMS, dateLS;
+};
+
+/* The version block of a DLL stand-in of the given version. */
+#define VERSION_INFO(major, minor, build, revision) { \
+    VERSION_SIGNATURE, VERSION_STRUCTURE, (major) << 16 | (minor), (build) << 16 | (revision), \
+    (major) << 16 | (minor), (build) << 16 | (revision), 0x3F, 0, 0x40004, 2, 0, 0, 0 }
 
 /* Reads a whole file; the data (to free), or NULL when it can't be read. */
 unsigned char *keys_read_file(const char *path, long *size);

@@ -1,7 +1,8 @@
 /*
  * Stand-in for the wizard's key library, Sydemex.dll (the maker's Windows DLL can't be had),
- * built into libSydemex.so beside Sydemex.exe. It makes real keys of its own kind (keys.c)
- * and stamps and moves identities in the FZ DLL stand-in's identity slot (fz.h).
+ * built under that name beside Sydemex.exe, with a version block of its own. It makes real
+ * keys of its own kind (keys.c) and stamps and moves identities in the FZ DLL stand-in's
+ * identity slot (fz.h).
  * kmtPeekMessage and kmtCaptureButton pump the Windows message queue and look for a click on
  * Abort in the original; Mono gives native code no such queue, so here they pump nothing and
  * report no click (0).
@@ -41,6 +42,8 @@ struct fz_file {
 };
 
 static int entry;
+
+__attribute__((used)) const struct fixed_file_info version_info = VERSION_INFO(3, 0, 1000, 1);
 
 int kmtGetFileVersion(const char *path, unsigned *major, unsigned *minor, unsigned *build, unsigned *revision)
 {

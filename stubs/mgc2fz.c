@@ -4,15 +4,8 @@
  * wizard reads and writes: a version block (VS_FIXEDFILEINFO) and an empty identity slot.
  */
 #include "fz.h"
+#include "keys.h"
 
-struct fixed_file_info {
-    unsigned int signature, strucVersion, fileVersionMS, fileVersionLS, productVersionMS,
-                 productVersionLS, flagsMask, flags, os, type, subtype, dateMS, dateLS;
-};
-
-__attribute__((used)) const struct fixed_file_info version_info = {
-    0xFEEF04BD, 0x00010000, 5 << 16 | 1200, FZ_BUILD << 16 | 1000, 5 << 16 | 1200, FZ_BUILD << 16 | 1000,
-    0x3F, 0, 0x40004, 2, 0, 0, 0
-};
+__attribute__((used)) const struct fixed_file_info version_info = VERSION_INFO(5, 1200, FZ_BUILD, 1000);
 
 __attribute__((used)) struct fz_slot identity_slot = { FZ_MARKER };

@@ -15,7 +15,7 @@ namespace Sydemex.Tests
         public void MainOpensTheWizardOnItsStartPageAndNextGoesToTheOrderStep()
         {
             Program.behavior = new behavior();
-            string title = null, version = null, keyVersion = null, timeFormat = null, user = null, installed = null, next = null;
+            string title = null, version = null, libraryVersion = null, keyVersion = null, timeFormat = null, user = null, installed = null, next = null;
             EventHandler idle = null;
             idle = (sender, e) =>
             {
@@ -28,6 +28,7 @@ namespace Sydemex.Tests
                 Func<string, string> text = name => main.Controls.Find(name, true).Single().Text;
                 title = main.Text;
                 version = text("labSydemexVersion");
+                libraryVersion = text("labSydemexDllVersion");
                 keyVersion = text("labProductKeyVersion");
                 timeFormat = text("labTimeFormat");
                 user = text("labUserName");
@@ -41,6 +42,8 @@ namespace Sydemex.Tests
 
             Assert.Equal(Wizard.Title(1), title);
             Assert.Equal("Sydemex.exe " + FileVersionInfo.GetVersionInfo(typeof(frmMain).Assembly.Location).FileVersion, version);
+            // The version block of the key library's stand-in (stubs/kmt.c).
+            Assert.Equal(string.Format(Resources.START_VERSION_SYDEMEX_DLL, 3, 0, 1000, 1), libraryVersion);
             Assert.Equal(string.Format(Resources.START_VERSION_PRODUCT_KEY, 3, 0), keyVersion);
             Assert.Equal(Resources.START_TIME_FORMAT_A, timeFormat);
             Assert.Equal(Resources.START_USERNAME + Environment.UserName, user);
@@ -55,7 +58,7 @@ namespace Sydemex.Tests
         /// </summary>
         [Theory]
         [InlineData("x64/mgc2fz.dll")]
-        [InlineData("libSydemex.so")]
+        [InlineData("Sydemex.dll")]
         public void StartEndsWithNoWindowWhenAPartIsMissing(string missing)
         {
             string build = AppDomain.CurrentDomain.BaseDirectory;
