@@ -103,7 +103,7 @@ Public Class SydeMexTests
             form.MenuItem4.PerformClick()
 
             Assert.NotNull(shown)
-            Assert.StartsWith("SydeMex Ver", product)
+            Assert.Equal("SydeMex Ver3.0", product)
             Assert.Equal("(C)2003-2010. Example Soft & J Sample. All rights reserved.", copyright)
             Assert.Equal(DialogResult.OK, shown.DialogResult)
             Assert.False(shown.Visible)
