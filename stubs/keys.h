@@ -12,7 +12,8 @@
 #define KEYS_LAST 1000          /* returned together with the last key */
 #define KEYS_ABORTED 1002       /* the progress callback asked to stop */
 
-/* A version block (VS_FIXEDFILEINFO): the signature, then the structure version. */
+/* A version block (VS_FIXEDFILEINFO), which the FZ DLL stand-in (mgc2fz.c) carries too: the
+   signature, then the structure version. */
 #define VERSION_SIGNATURE 0xFEEF04BDu
 #define VERSION_STRUCTURE 0x00010000u
 
