@@ -178,7 +178,8 @@ Public Class SydeMex
 
         lbaProcess.Text = "Processed time : " & m_tTime.Minutes.ToString("0#:") & m_tTime.Seconds.ToString("0#:") & m_tTime.Milliseconds.ToString("00#")
 
-        MenuItem2.Enabled = True
+        ' Save As needs a listed run; a run that returns non-zero leaves the list empty.
+        MenuItem2.Enabled = (iResultKey = 0)
         lsvKey.EndUpdate()
 
         EnableDlgItem()
@@ -258,7 +259,7 @@ Public Class SydeMex
 
         Me.Cursor = Cursors.WaitCursor
 
-        Dim sw As StreamWriter
+        Dim sw As StreamWriter = Nothing
         Dim stdate As String = Format(Now, "DATE: yyyy/MM/dd HH:mm")
 
         Try
@@ -360,14 +361,14 @@ Public Class SydeMex
                     pgb1.Value = i
                 End If
             Next i
-
-            sw.Close()
         Catch ex As Exception
             MessageBox.Show( _
                 String.Format("The process failed: {0}.", ex.ToString()), _
                 "SydeMex", _
                 MessageBoxButtons.OK, _
                 MessageBoxIcon.Error)
+        Finally
+            If sw IsNot Nothing Then sw.Close()
         End Try
 
         pgb1.Value = 0

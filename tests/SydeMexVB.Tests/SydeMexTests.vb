@@ -53,6 +53,18 @@ Public Class SydeMexTests
 
             form.btnExcute.PerformClick()
             Assert.NotEqual(first, Keys(form))
+
+            ' A run that the library refuses lists nothing, so Save As goes off.
+            Dim refused As zalnelia3fx.MF_INITIAL_DATA
+            Try
+                zalnelia3fx.mfInitialize(refused)
+                form.btnExcute.PerformClick()
+                Assert.Equal(0, form.lsvKey.Items.Count)
+                Assert.False(form.MenuItem2.Enabled)
+            Finally
+                refused.nKeyVersion = 30
+                zalnelia3fx.mfInitialize(refused)
+            End Try
         End Using
     End Sub
 
