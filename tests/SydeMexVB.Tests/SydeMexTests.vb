@@ -55,7 +55,7 @@ Public Class SydeMexTests
             Assert.NotEqual(first, Keys(form))
 
             ' A run that the library refuses lists nothing, so Save As goes off.
-            Dim refused As zalnelia3fx.MF_INITIAL_DATA
+            Dim refused As New zalnelia3fx.MF_INITIAL_DATA
             Try
                 zalnelia3fx.mfInitialize(refused)
                 form.btnExcute.PerformClick()
