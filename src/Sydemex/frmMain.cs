@@ -61,22 +61,22 @@ namespace Sydemex
 
             // All screens are built once here and kept for the whole run. ShowForm picks one by
             // step instead of creating it.
-            m_frmOrder = new frmRadioButtons(4);
-            m_frmManufacture = new frmTextBox(1);
-            m_frmProductName = new frmTextBox(4);
-            m_frmFigures = new frmRadioButtons(1);
+            m_frmOrder = new frmRadioButtons(frmRadioButtons.ORDER);
+            m_frmManufacture = new frmTextBox(frmTextBox.MANUFACTURE);
+            m_frmProductName = new frmTextBox(frmTextBox.PRODUCTNAME);
+            m_frmFigures = new frmRadioButtons(frmRadioButtons.FIGURES);
 
-			m_frmHardware = new frmRadioButtons(0);     //製造施設→ハードウェア
-            m_frmTool = new frmRadioButtons(5);
-            m_frmNotes = new frmTextBox(2);             // 発行番号（通し番号、発注書、発行番号　）
+			m_frmHardware = new frmRadioButtons(frmRadioButtons.HARDWARE);     //製造施設→ハードウェア
+            m_frmTool = new frmRadioButtons(frmRadioButtons.TOOL);
+            m_frmNotes = new frmTextBox(frmTextBox.NOTES);             // 発行番号（通し番号、発注書、発行番号　）
             m_frmConditions = new frmConditions();      // 開始番号、玉数（終了番号は、開始番号＋玉数－１で求める）
             m_frmExecuting1 = Program.CreateExcuting1Form();       // シリアル番号の生成（新規登録のみ）
             m_frmFinish = new frmFinish();              // シリアル番号の生成完了（新規登録のみ）
 
-            m_frmHisPurpose = new frmRadioButtons(2);   // 目的種別（テスト、消費者）
-            m_frmMagicCode = new frmTextBox(0);         // 認証コード（試験用）
-            m_frmProductkey = new frmTextBox(3);        // プロダクトキー（実使用の場合のみ）
-            m_frmSource = new frmTextBox(5);            // データ元号機識別番号（実使用の場合のみ）
+            m_frmHisPurpose = new frmRadioButtons(frmRadioButtons.HIS_PURPOSE);   // 目的種別（テスト、消費者）
+            m_frmMagicCode = new frmTextBox(frmTextBox.MAGICCODE);         // 認証コード（試験用）
+            m_frmProductkey = new frmTextBox(frmTextBox.PRODUCTKEY);        // プロダクトキー（実使用の場合のみ）
+            m_frmSource = new frmTextBox(frmTextBox.SOURCE);            // データ元号機識別番号（実使用の場合のみ）
             m_frmExecuting2 = new frmExecuting2();      // ライセンスデータの生成（実使用の場合のみ）
 
             // コントロールを追加
