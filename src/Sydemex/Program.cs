@@ -342,7 +342,7 @@ namespace Sydemex
                     // For the source step, focus goes to the browse button, and the text box only
                     // shows the chosen path.
                     btnRefer.Focus();
-                    orderContent = 2;
+                    orderContent = ORDER_HERMITCRAB;
                     break;
                 case (PRODUCTNAME):
                     labMessage.Text = Properties.Resources.PRODUCTNAME_MESSAGE;
@@ -353,7 +353,7 @@ namespace Sydemex
                     labMessage.Text = Properties.Resources.PRODUCTKEY_MESSAGE;
                     txbTextBox.MaxLength = (int)Program.behavior.figures;
                     txbTextBox.ImeMode = ImeMode.Disable;
-                    orderContent = 2;
+                    orderContent = ORDER_HERMITCRAB;
                     break;
                 case (NOTES):
                     labMessage.Text = Properties.Resources.NOTES_MESSAGE;
@@ -362,7 +362,7 @@ namespace Sydemex
                     txbTextBox.MaxLength = 500;
                     txbTextBox.ImeMode = ImeMode.NoControl;
                     btnNext.Enabled = true;
-                    orderContent = 1;
+                    orderContent = ORDER_SYDEMEX;
                     break;
                 case (MANUFACTURE):
                     labMessage.Text = Properties.Resources.MANUFACTURE_MESSAGE;
@@ -374,7 +374,7 @@ namespace Sydemex
                     // Eight characters is the full width of a 32-bit value in hex.
                     txbTextBox.MaxLength = 8; // in this case
                     txbTextBox.ImeMode = ImeMode.Disable;
-                    orderContent = 2;
+                    orderContent = ORDER_HERMITCRAB;
                     break;
             }
             SetImage(orderContent);
@@ -575,9 +575,9 @@ namespace Sydemex
                 bs = Properties.Resources.OUTPUT_X86;
             }
             outputDirectory += bs;
-            // Only step order 2 adds the installer or inside subfolder and targets the installer
-            // file name. Other orders target the DLL name.
-            if (order == 2)
+            // Only order ORDER_HERMITCRAB adds the installer or inside subfolder and targets the
+            // installer file name. Other orders target the DLL name.
+            if (order == ORDER_HERMITCRAB)
             {
                 if (Program.behavior.hisPurpose == 1)
                 {

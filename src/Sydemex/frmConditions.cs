@@ -6,7 +6,8 @@ namespace Sydemex
     #region UI
     /// <summary>
     /// Wizard step that shows the chosen settings before running. It has two layouts, selected by
-    /// InitializeForm: 2 for the output conditions and anything else for the operating conditions.
+    /// InitializeForm: ORDER_HERMITCRAB for the output conditions and anything else for the
+    /// operating conditions.
     /// </summary>
     public class frmConditions : Sydemex.frmStep
     {
@@ -24,7 +25,7 @@ namespace Sydemex
         private System.Windows.Forms.Label labCondition8a;
         /// <summary>
         /// Designer geometry of labCondition8b and the top of labCondition8a, captured once so the
-        /// order-2 layout can restore what the other layout overwrites.
+        /// ORDER_HERMITCRAB layout can restore what the other layout overwrites.
         /// </summary>
         private int _lab8bH, _lab8bL, _lab8bT, _lab8bW;
         private int _lab8aT;
@@ -80,14 +81,14 @@ namespace Sydemex
 
         #region [初期化]
         /// <summary>
-        /// orderContent 2 restores the designer layout for paths. Any other value moves label 8b up
+        /// ORDER_HERMITCRAB restores the designer layout for paths. Any other value moves label 8b up
         /// to 16 pixels below 7b and widens it to 408 by 36 for notes. Both branches set every
         /// property the other branch changes, so switching back and forth always leaves a
         /// consistent layout.
         /// </summary>
         public void InitializeForm(int orderContent)
         {
-            if (orderContent == 2)
+            if (orderContent == ORDER_HERMITCRAB)
             {
                 // 出力条件
                 this.labCondition8b.Height = this.lab8bH;
@@ -134,7 +135,7 @@ namespace Sydemex
             {
                 switch (this.order)
                 {
-                    case 2:
+                    case ORDER_HERMITCRAB:
                         this.labCondition1.Text = Sydemex.Properties.Resources.CONDITIONS_MANUFACTURE + 
                                                   Program.behavior.manufacture;
                         this.labCondition2.Text = Sydemex.Properties.Resources.CONDITIONS_PRODUCT_NAME + 

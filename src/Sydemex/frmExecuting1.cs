@@ -117,7 +117,7 @@ namespace Sydemex
         #region [初期化]
         public void InitializeForm()
         {
-            this.SetImage(1);
+            this.SetImage(ORDER_SYDEMEX);
         }
         #endregion
 

@@ -48,7 +48,7 @@ namespace Sydemex
 		/// </summary>
 		public void InitializeForm()
 		{
-			SetImage(2);
+			SetImage(ORDER_HERMITCRAB);
 		}
 		
 		//====================================================

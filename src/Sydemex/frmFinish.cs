@@ -83,9 +83,9 @@ namespace Sydemex
 			// with ellipsis to hold it.
 			labResult1.Text = Program.behavior.errMessage;
 
-			// When order is 2, the elapsed-time line is emptied instead of showing
+			// When order is ORDER_HERMITCRAB, the elapsed-time line is emptied instead of showing
 			// behavior.elapsedTime.
-			if (order == 2)
+			if (order == ORDER_HERMITCRAB)
 			{
 				labElapsedTime.Text = "";
 			}

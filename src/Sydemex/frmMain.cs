@@ -144,7 +144,7 @@ namespace Sydemex
             stepCount = stepCount + Number;
 
             // 専用モード
-            if (order == 2)
+            if (order == frmStep.ORDER_HERMITCRAB)
             {
                 // ステップ
                 switch(stepCount)
@@ -315,8 +315,8 @@ namespace Sydemex
                             isMoveCursor = m_frmFinish.moveCursor;
                             break;
                         }
-                    // This works the same as the order 2 path, but the general sequence has 11
-                    // steps, so 12 and above end the run here.
+                    // This works the same as the ORDER_HERMITCRAB path, but the general sequence has
+                    // 11 steps, so 12 and above end the run here.
                     default:
                         {
                             stepCount = STEP_END;

@@ -120,14 +120,14 @@ namespace Sydemex
 				this.radButton3.Text = global::Sydemex.Properties.Resources.HARDWARE_HDD_AND_CPU;
 				this.radButton2.Text = global::Sydemex.Properties.Resources.HARDWARE_CPU;
 				this.radButton1.Text = global::Sydemex.Properties.Resources.HARDWARE_HDD;
-				imageNumber = 1;
+				imageNumber = ORDER_SYDEMEX;
 				break;
 			case TOOL:
 				this.labMessage.Text = global::Sydemex.Properties.Resources.TOOL_MESSAGE;
 				this.radButton3.Text = global::Sydemex.Properties.Resources.TOOL_RAD_VB;
 				this.radButton2.Text = global::Sydemex.Properties.Resources.TOOL_RAD_CS;
 				this.radButton1.Text = global::Sydemex.Properties.Resources.TOOL_RAD_C;
-				imageNumber = 1;
+				imageNumber = ORDER_SYDEMEX;
 				break;
 			case ORDER:
 				this.labMessage.Text = global::Sydemex.Properties.Resources.ORDER_MESSAGE;
@@ -136,7 +136,7 @@ namespace Sydemex
 				this.radButton3.Visible = false;
 				this.radButton2.Text = global::Sydemex.Properties.Resources.ORDER_RAD_HERMITCRAB;
 				this.radButton1.Text = global::Sydemex.Properties.Resources.ORDER_RAD_SYDEMEX;
-				imageNumber = 0;
+				imageNumber = ORDER_UNKNOWN;
 				break;
 			case HIS_PURPOSE:
 				this.labMessage.Text = global::Sydemex.Properties.Resources.HIS_PURPOSE_MESSAGE;
