@@ -267,7 +267,7 @@ namespace Sydemex
             // Magic codes are reset so a failed run reports zero rather than a stale value.
             Program.behavior.magicCode32 = 0;
             Program.behavior.magicCode64 = 0;
-            for (int i = 0; i <= 1; i++)
+            for (int i = BIT32; i <= BIT64; i++)
             {
                 // ダイナミック用　nフォルダへファイルコピー
                 System.IO.File.Copy(source[i], output[i, INSIDE32]);

@@ -159,8 +159,8 @@ namespace Sydemex
 				// which option gets which count.
 				kmt.kmtGetCountNumber(-1);
 				kmt.kmtGetCountNumber(1);
-				this.numberOfKeys[0] = kmt.kmtGetCountNumber(1);
-				this.numberOfKeys[1] = kmt.kmtGetCountNumber(1);
+				this.numberOfKeys[FIGURE_16] = kmt.kmtGetCountNumber(1);
+				this.numberOfKeys[FIGURE_18] = kmt.kmtGetCountNumber(1);
 				break;
 			}
 
