@@ -159,7 +159,7 @@ namespace Sydemex
                         this.labCondition8b.Text = Program.behavior.outputDirectory;
                         break;
                     default:
-                        string version = string.Format(Sydemex.Properties.Resources.CONDITIONS_NUMBER_OF_FIGURES, 
+                        string numberOfFigures = string.Format(Sydemex.Properties.Resources.CONDITIONS_NUMBER_OF_FIGURES, 
                                                         Program.behavior.figures, Program.behavior.numberOfKeys);
                         string hard;
                         // Any hardware value other than 1 or 2 falls back to the HDD text.
@@ -196,7 +196,7 @@ namespace Sydemex
                                                   Program.behavior.productName;
                         this.labCondition3.Text = Sydemex.Properties.Resources.CONDITIONS_APPLICATION_ID;
                         this.labCondition4.Text = Sydemex.Properties.Resources.CONDITIONS_VSI;
-                        this.labCondition5.Text = version;
+                        this.labCondition5.Text = numberOfFigures;
                         this.labCondition6.Text = hard;
                         this.labCondition7a.Text = Sydemex.Properties.Resources.CONDITIONS_PROGRAMING_TOOL + 
                                                    program;

@@ -208,10 +208,10 @@ namespace Sydemex
             // The delegate is held in a local for the duration of the native call. It must stay
             // alive while kmtGenerateKeys can still call it back.
             PROGRESS cbtFunc = new PROGRESS(Progress);
-            ProgressParams id = default(ProgressParams);
-            id.HandleMain = this.Handle;
-            id.HandleButton = this.btnNext.Handle;
-            int err_code = kmt.kmtGenerateKeys(Program.behavior.numberOfKeys, m_szID, cbtFunc, ref id);
+            ProgressParams progressParams = default(ProgressParams);
+            progressParams.HandleMain = this.Handle;
+            progressParams.HandleButton = this.btnNext.Handle;
+            int err_code = kmt.kmtGenerateKeys(Program.behavior.numberOfKeys, m_szID, cbtFunc, ref progressParams);
             this.Cursor = Cursors.Default;
             return err_code;
         }
@@ -330,10 +330,10 @@ namespace Sydemex
                                             DateTime.Now.ToString("G", DateTimeFormatInfo.InvariantInfo));
 
             // Ｑキーライブラリ情報
-            int iveKey = kmt.kmtGetVersionOfKey();
+            int keyVersion = kmt.kmtGetVersionOfKey();
             // The key version is encoded as tens and units. For example, 23 is written as 2 and 3.
             sw.WriteLine(string.Format(Sydemex.Properties.Resources.SAVE_FILE_KEY_VERSION,
-                                       iveKey / 10, iveKey - ((iveKey / 10) * 10) ));
+                                       keyVersion / 10, keyVersion - ((keyVersion / 10) * 10) ));
             int mode = kmt.kmtGetFormatOfTime();
             string modeStr;
             if (mode == 1)

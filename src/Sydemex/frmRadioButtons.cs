@@ -215,7 +215,7 @@ namespace Sydemex
 		private void btnNext_Click(object sender, System.EventArgs e)
 		{
 			//移動先のフォーム
-			int order = 1;
+			int steps = 1;
 
 			switch (myPurpose) {
 			case HARDWARE:
@@ -278,7 +278,7 @@ namespace Sydemex
 					Program.behavior.hisPurpose = 1;
 
 					// 次へ進むフォームに、インストーラー設定画面を指定する
-					order = 2;
+					steps = 2;
 				}
 				else {
 					// 通常製品で利用
@@ -301,8 +301,8 @@ namespace Sydemex
 				break;
 			}
 			
-			//「order」フォームへ
-			ShowForm(order);
+			//「steps」先のフォームへ
+			ShowForm(steps);
 		}
 		
 		/// <summary>
