@@ -101,7 +101,7 @@ namespace Sydemex
                      fileVersion = new string[3];
             for (int i = 0; i < 3; i++)
             {
-                int result = kmt.kmtGetFileVersion(fileNames[i], ref major[i], ref minor[i], ref build[i], ref revision[i]);
+                kmt.kmtGetFileVersion(fileNames[i], ref major[i], ref minor[i], ref build[i], ref revision[i]);
                 fileVersion[i] = String.Format(formats[i], major[i], minor[i], build[i], revision[i]);
             }
             labSydemexVersion.Text = fileVersion[0];

@@ -474,10 +474,9 @@ namespace Sydemex
             }
             sw.Close();
 
-            int rc = 0;
             this.pgbGenerating.Value = 100;
             this.Cursor = Cursors.Default;
-            return rc;
+            return 0;
         }
         #endregion
         
