@@ -73,7 +73,7 @@ namespace Sydemex
         /// <summary>
         /// The start step reports true here, and the text steps report false.
         /// </summary>
-        public bool moveCursor
+        public override bool moveCursor
         {
             get
             {
@@ -317,7 +317,7 @@ namespace Sydemex
         private Button btnRefer;
         private OpenFileDialog openFileDialog;
 
-        public bool moveCursor
+        public override bool moveCursor
         {
             get
             {

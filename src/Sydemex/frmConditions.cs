@@ -31,7 +31,7 @@ namespace Sydemex
         private int _lab8aT;
         #endregion
 
-        public bool moveCursor
+        public override bool moveCursor
         {
             get
             {

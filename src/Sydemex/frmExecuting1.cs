@@ -40,7 +40,7 @@ namespace Sydemex
         private const int OUTSIDE64 = 4;
         private const int INSTALLER64 = 5;
 
-        public bool moveCursor
+        public override bool moveCursor
         {
             get
             {
