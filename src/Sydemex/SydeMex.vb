@@ -39,8 +39,7 @@ Public Class SydeMex
         rbtFigure18.Checked = True
         rbtFigure18.Focus()
         btnCancel.Enabled = False
-        Dim i As Integer
-        i = mfGetCountNumber(-1)
+        mfGetCountNumber(-1)
 
         ' Increment, Minimum and Maximum all take the same value, so the count can only be that
         ' one number.
