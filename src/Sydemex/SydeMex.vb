@@ -53,7 +53,7 @@ Public Class SydeMex
         m_lpIdentity.Initialize()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcute.Click
+    Private Sub btnExcute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcute.Click
 
         mfPeekMessage(Me.Handle)
 
@@ -76,7 +76,7 @@ Public Class SydeMex
         Dim nMinor As Integer
         Dim nAssembly As Integer
         Dim nRevision As Integer
-        Dim nMagicKey As Integer = 18 'ワーク変数
+        Dim nFigures As Integer = 18 'ワーク変数
 
         'パラメータを設定する
         Dim iKeyCount As Integer
@@ -89,9 +89,9 @@ Public Class SydeMex
         Dim dtNow As DateTime = Date.Now
         ' Built from day to millisecond. The display shows only minutes, seconds and milliseconds
         ' of the difference, so 1 min 5 s 42 ms reads 01:05:042.
-        Dim m_sTime As TimeSpan = New TimeSpan(dtNow.Day, dtNow.Hour, dtNow.Minute, dtNow.Second, dtNow.Millisecond)
+        Dim tsStart As TimeSpan = New TimeSpan(dtNow.Day, dtNow.Hour, dtNow.Minute, dtNow.Second, dtNow.Millisecond)
 
-        Dim m_tTime As TimeSpan
+        Dim tsProcess As TimeSpan
 
         mfGetFileVersion("SydeMex.exe", nMajor, nMinor, nAssembly, nRevision)
 
@@ -139,7 +139,7 @@ Public Class SydeMex
                 iResult = mfGetKeysEx(0, 2, 0, m_lpIdentity, sCreatedKey, AddressOf fncCallback)
                 ' The buffer holds 32 characters and only the first 18 are kept, matching the
                 ' 18-digit option.
-                m_items(i).SubItems.Add(sCreatedKey.Remove(nMagicKey))
+                m_items(i).SubItems.Add(sCreatedKey.Remove(nFigures))
                 If iResult = 1000 Then
                     pib1.BackColor = Color.Red
                     pib1.Refresh()
@@ -171,11 +171,11 @@ Public Class SydeMex
 
         'プロセス時間を表示
         dtNow = Date.Now
-        m_tTime = New TimeSpan(dtNow.Day, dtNow.Hour, dtNow.Minute, dtNow.Second, dtNow.Millisecond)
+        tsProcess = New TimeSpan(dtNow.Day, dtNow.Hour, dtNow.Minute, dtNow.Second, dtNow.Millisecond)
 
-        m_tTime = m_tTime.Subtract(m_sTime)
+        tsProcess = tsProcess.Subtract(tsStart)
 
-        lbaProcess.Text = "Processed time : " & m_tTime.Minutes.ToString("0#:") & m_tTime.Seconds.ToString("0#:") & m_tTime.Milliseconds.ToString("00#")
+        lbaProcess.Text = "Processed time : " & tsProcess.Minutes.ToString("0#:") & tsProcess.Seconds.ToString("0#:") & tsProcess.Milliseconds.ToString("00#")
 
         ' Save As needs a listed run; a run that returns non-zero leaves the list empty.
         MenuItem2.Enabled = (iResultKey = 0)
@@ -204,8 +204,8 @@ Public Class SydeMex
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         Try
-            Dim form3 As New Version
-            form3.ShowDialog() ' show as dialog window
+            Dim frmVersion As New Version
+            frmVersion.ShowDialog() ' show as dialog window
         Catch ex As Exception
             MessageBox.Show( _
                 String.Format("The process failed: {0}.", ex.ToString()), _
@@ -351,10 +351,10 @@ Public Class SydeMex
             For i = 0 To cRecords
                 lvi = lsvKey.Items(i)
                 fr.strNumber = lvi.Text
-                fr.strReturnCode = lvi.SubItems(1).Text
+                fr.strKey = lvi.SubItems(1).Text
                 sw.Write(fr.strNumber + ControlChars.Tab + _
                          ControlChars.Tab)
-                sw.Write(fr.strReturnCode + ControlChars.Cr + ControlChars.Lf)
+                sw.Write(fr.strKey + ControlChars.Cr + ControlChars.Lf)
                 ' The bar moves only every 1000 records, to limit repaints.
                 If i Mod 1000 = 0 Then
                     pgb1.Value = i
@@ -407,7 +407,7 @@ Public Class SydeMex
     ''' </summary>
     Structure FileRecord
         Dim strNumber As String   '数字の部分
-        Dim strReturnCode As String  '文字の部分
+        Dim strKey As String  '文字の部分
     End Structure
 
 #End Region
