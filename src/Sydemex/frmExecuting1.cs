@@ -3,7 +3,6 @@ namespace Sydemex
     using System;
     using System.Text;
     using System.Windows.Forms;
-    using System.Runtime.InteropServices;
     using System.IO;
     using System.Globalization;
     using System.Diagnostics;
