@@ -81,8 +81,8 @@ namespace Sydemex
 
         #region [初期化]
         /// <summary>
-        /// ORDER_HERMITCRAB restores the designer layout for paths. Any other value moves label 8b up
-        /// to 16 pixels below 7b and widens it to 408 by 36 for notes. Both branches set every
+        /// ORDER_HERMITCRAB restores the designer layout for paths. Any other value moves label 8b
+        /// up to 16 pixels below 7b and widens it to 408 by 36 for notes. Both branches set every
         /// property the other branch changes, so switching back and forth always leaves a
         /// consistent layout.
         /// </summary>
